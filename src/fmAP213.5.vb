@@ -206,7 +206,40 @@ ErrHandle:
         Resume Next
     End Sub
 
-    Private Sub cmdPrintS_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPrintS.Click
+    ''' <summary>
+    ''' Prints the cash-count sheet: the denominations to fill in, and the cash amount.
+    ''' </summary>
+    Private Sub PrintCashCount(ByVal pvCash As Decimal)
+        Dim lvFmt, lvTitle, lvData As String
+
+        On Error GoTo ErrHandle
+        With moPrintForm.vsp
+            lvTitle = _T("點鈔表")
+            .Paragraph = lvTitle
+            moPrintForm.AddFGLine(lvTitle)
+            .FontSize = 9
+            lvFmt = ">1000#^700#>1000;"
+            lvTitle = _T("面 額#數 量#金 額;")
+            .AddTable(lvFmt, "", lvTitle)
+            moPrintForm.AddFGLine(lvTitle)
+            For Each lvValue As String In {"2000", "1000", "500", "200", "100", "50", "10", "5", "1"}
+                lvData = lvValue & "##;"
+                .AddTable(lvFmt, lvTitle, lvData, "", "", True)
+                moPrintForm.AddFGLine(lvData)
+            Next
+            lvData = _T("總金額#") & FormatFS(pvCash, gAmtFmt) & ";"
+            .AddTable(">1200#>1500;", lvTitle, lvData, "", "", True)
+            moPrintForm.AddFGLine(lvData)
+        End With
+L999:
+        On Error Resume Next
+        Exit Sub
+ErrHandle:
+        ErrorProc("PrintCashCount")
+        Resume Next
+    End Sub
+
+    Private Sub cmdPrintS_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPrintS.Click, cmdPrint.Click
         Dim lvCasher, lvOPDate, lvShiftID As Object
         Dim lvMsg, lvResult As String
 
@@ -232,9 +265,10 @@ ErrHandle:
             GoTo L999
         End If
 
+        ' cmdPrint prints the A4 report, cmdPrintS the 8cm one on the receipt printer.
         ' The button stays disabled while printing. L999 re-enables it and restores the cursor on
         ' every exit path.
-        cmdPrintS.Enabled = False
+        sender.Enabled = False
         Me.Cursor = Cursors.WaitCursor
 
         ' The cashier is passed only when its box is shown; otherwise it is empty.
@@ -243,10 +277,10 @@ ErrHandle:
         Else
             lvCasher = ""
         End If
-        Call PrintShiftRpt(lvOPDate, lvShiftID, lvCasher, "", "Y")
+        Call PrintShiftRpt(lvOPDate, lvShiftID, lvCasher, "", IIf(sender Is cmdPrintS, "Y", ""))
 L999:
         On Error Resume Next
-        cmdPrintS.Enabled = True
+        sender.Enabled = True
         Me.Cursor = Cursors.Default
         Exit Sub
 ErrHandle:

@@ -897,7 +897,7 @@ LoopOcheckRemarkDiscountGroup:
                         .FontSize = 11
                         .FontBold = True
                         ' 2009/09/11  顯示券抵數量
-                        sTmp1 = "(_T(券抵數):" & vCouponQty & ", _T(金額):" & FormatFS(vCouponAmt, gAmtFmt) & ")"
+                        sTmp1 = "(" & _T("券抵數:") & vCouponQty & ", " & _T("金額:") & FormatFS(vCouponAmt, gAmtFmt) & ")"
                         .Paragraph = sTmp1
                         moPrintForm.AddFGLine(sTmp1)
                         .FontBold = False
