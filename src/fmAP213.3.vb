@@ -80,6 +80,18 @@ L1:
         GoTo L0
     End Sub
 
+    ''' <summary>Asks for the cashier whose checks the report keeps to; empty means all.</summary>
+    Private Sub cmdCasher_Click(sender As Object, e As EventArgs) Handles cmdCasher.Click
+        On Error GoTo L1
+        txtCasher.Text = Trim(InputBox(_T("請輸入收銀員代號"), lblTitle.Text, txtCasher.Text))
+L0:
+        On Error Resume Next
+        Return
+L1:
+        ErrorProc("cmdCasher_Click")
+        GoTo L0
+    End Sub
+
     ''' <summary>Shows or hides Panel1, the hidden print options.</summary>
     Private Sub lblTitle_Click(sender As Object, e As EventArgs) Handles lblTitle.Click
         Panel1.Visible = Not Panel1.Visible

@@ -5,13 +5,15 @@ Imports C1.Win.C1FlexGrid.Classic
 Public Class frmVSPBlank
     Inherits Form
 
-    Friend WithEvents vsp As New AxVSPrinter8Lib.AxVSPrinter With {.Dock = DockStyle.Fill}
+    Friend WithEvents vsp As New AxVSPrinter8Lib.AxVSPrinter With {.Size = New Size(800, 1130)}
+    Friend WithEvents pnlPage As New Panel With {.Dock = DockStyle.Fill, .AutoScroll = True}
     Friend WithEvents fg As New C1FlexGridClassic With {.Dock = DockStyle.Right, .Width = 420, .Cols = 4}
 
     Public Sub New()
         Me.ClientSize = New Size(1000, 700)
         Me.StartPosition = FormStartPosition.CenterScreen
-        Me.Controls.Add(vsp)
+        pnlPage.Controls.Add(vsp)
+        Me.Controls.Add(pnlPage)
         Me.Controls.Add(fg)
     End Sub
 

@@ -91,7 +91,7 @@ Public Class ReportTests
     Public Sub CashierAndPOSFilters_KeepToTheirChecks()
         ResetData("ShiftReportByCasher", "Y")
         Using f As fmAP213 = ScreenTests.OpenWithShift("2")
-            f.txtCasher.Text = "U02"
+            ScreenTests.TypeInto(Sub() f.cmdCasher.PerformClick(), "U02")
             Dim loLines = PrintReport(Sub() f.cmdPrint.PerformClick())
             AssertHasAll(loLines, "班別#收銀員#結帳金額", "2#U02#600", "S2-0000002#600#100#+現金")
             Assert.Contains("帳單共1筆", LineOf(loLines, "總客數:2"))

@@ -13,10 +13,11 @@ Public Class ScreenTests
         End Using
     End Sub
 
-    Private Sub TypeDate(ByVal f As fmAP213, ByVal psText As String)
-        Answer(Of Form)(Sub() Raise(f.txtOpDate, "OnDoubleClick"),
+    ''' <summary>Runs poAction and types psText into the InputBox that it opens.</summary>
+    Friend Shared Sub TypeInto(ByVal poAction As Action, ByVal psText As String)
+        Answer(Of Form)(poAction,
                         Sub(box)
-                            If box Is f Then Return
+                            If TypeOf box Is fmAP213 Then Return
                             box.Controls.OfType(Of TextBox)().Concat(box.Controls.Cast(Of Control).SelectMany(Function(c) c.Controls.OfType(Of TextBox)())).First().Text = psText
                             CType(box.AcceptButton, Button).PerformClick()
                         End Sub)
@@ -26,9 +27,9 @@ Public Class ScreenTests
     Public Sub DoubleClickOnOpDate_TakesADateAndRefusesOtherText()
         ResetData()
         Using f As fmAP213 = OpenMain()
-            TypeDate(f, "2026/12/1")
+            TypeInto(Sub() Raise(f.txtOpDate, "OnDoubleClick"), "2026/12/1")
             Assert.Equal("2026-12-01", f.txtOpDate.Text)
-            TypeDate(f, "abc")
+            TypeInto(Sub() Raise(f.txtOpDate, "OnDoubleClick"), "abc")
             Assert.Equal("2026-12-01", f.txtOpDate.Text)
             Assert.Contains("abc", f.lblMsg.Text)
         End Using
@@ -62,6 +63,7 @@ Public Class ScreenTests
             Dim loLines = PrintReport(Sub() f.cmdPrint.PerformClick())
             Assert.Contains("A-廚房#1,000#67%", loLines)
             Assert.Contains("B部門#500#33%", loLines)
+            Assert.Contains("1,500", LineOf(loLines, "各部門合計"))
             Assert.Contains("1,500", LineOf(loLines, "營收總額"))
             Assert.Contains("-100", LineOf(loLines, "折價合計"))
             Assert.Contains("1,400", LineOf(loLines, "營收淨額"))
