@@ -32,7 +32,7 @@ Partial Public Class fmAP213
         fiWork = My.Computer.FileSystem.GetFileInfo(sStartPath & "\" & sFileName)
         Dim sVerId As Object = fiWork.CreationTime
 
-        Dim ttwork As New ToolTip()
+        Static ttwork As New ToolTip()
         ttwork.SetToolTip(Me.lblProgID, CStr(sVerId))
 
 L0:

@@ -57,7 +57,9 @@ Partial Public Class fmAP213
             osShiftCond = osShiftCond & " Where c.OPDate = " & goFC.QuotDate(pvOPDate)
         End If
         ' In SQL a NULL BillTime also fails this test, so unbilled checks are always left out.
+        ' Deleted checks (DelMark "X") are left out too.
         osShiftCond = osShiftCond & "  And c.BillTime <> '' "
+        osShiftCond = osShiftCond & "  And c.DelMark <> 'X' "
 
         osShiftCond = osShiftCond & "  And c.ShiftID = " & QuotStr(pvShiftID)
         If mvShiftReportByPOSID = "Y" Then
@@ -217,14 +219,15 @@ Partial Public Class fmAP213
             If chkFreeAmt2.Checked Then oDeptTotal = oDeptTotal + oFreeAmt2
 
             vSQL = ""
-            ' Unlike the department base, this grouping does not filter ItemType 'NI'. The rows
-            ' therefore need not add up to oDeptTotal, and any positive gap is printed as the
+            ' Like the department base, this grouping leaves out NI lines. Lines without a
+            ' department have no row, so any positive gap to oDeptTotal is printed as the
             ' remainder line.
             vSQL = vSQL & "SELECT i.RefKPType as KPType, Sum(i.Qty) as SumQty, Sum(i.Amt) as SumAmt "
             vSQL = vSQL & "  FROM ORDERI i Left Join Ocheck c "
             vSQL = vSQL & "    on i.RefCheckNo = c.CheckNo"
             vSQL = vSQL & osShiftCond
             vSQL = vSQL & "   AND ( i.RefKPType is NULL or i.RefKPType <> 'NI' )"
+            vSQL = vSQL & "   AND i.ItemType <> 'NI' "
             vSQL = vSQL & "   AND i.Price >= 0 "
             vSQL = vSQL & " GROUP BY i.RefKPType"
             vSQL = vSQL & " Order By i.RefKPType "
@@ -269,6 +272,7 @@ Partial Public Class fmAP213
                     vSQL = vSQL & "    on i.RefCheckNo = c.CheckNo"
                     vSQL = vSQL & osShiftCond
                     vSQL = vSQL & "   AND i.RefKPType = " & QuotStr(oKPType)
+                    vSQL = vSQL & "   AND i.ItemType <> 'NI' "
                     vSQL = vSQL & "   AND i.Amt = 0 "
                     vSQL = vSQL & "    AND i.Price > 0 "
                     rs2 = goFC.Execute(vSQL)
@@ -466,6 +470,17 @@ NextItem:
                 oTmp = oTmp - oFreeAmt2
             End If
             If chkPayType3NI.Checked Then
+                ' The company treat is the pay-type 3 part of the bills; the prepaid (NI) items on
+                ' its bills are not in the revenue, so they come back in oSumDeduct.
+                vSQL = "SELECT Sum(CASE c.PayType WHEN '3' THEN c.CheckAmt - c.CashAmt WHEN 'X' THEN c.PayAmt3 ELSE 0 END) as CompanyTotal"
+                vSQL = vSQL & "  FROM OCHECK c " & osShiftCond
+                rs1 = goFC.Execute(vSQL)
+                oCompanyTotal = ValFS(rs1!CompanyTotal & "")
+                vSQL = "SELECT Sum(i.Amt) as SumNI FROM ORDERI i LEFT JOIN OCHECK c ON i.RefCheckNo = c.CheckNo " & osShiftCond
+                vSQL = vSQL & "   AND c.PayType = '3' AND ( i.RefKPType = 'NI' or i.ItemType = 'NI' ) AND i.Price >= 0 "
+                rs1 = goFC.Execute(vSQL)
+                oSumDeduct = ValFS(rs1!SumNI & "")
+                nCalcCardAmt = oCompanyTotal
                 oTmp = oTmp - oCompanyTotal
                 If oSumDeduct <> 0 Then
                     oTmp = oTmp + oSumDeduct
@@ -558,7 +573,7 @@ NextItem:
             oL = "<1350#>450#>1000;"
             oM = _T(" 預收項目#數量#金 額 ;")
             If Not rs1.EOF Then
-                moPrintForm.AddFGLine(oM)
+                .AddTable(oL, "", oM) : moPrintForm.AddFGLine(oM)
             End If
             Do Until rs1.EOF
                 oItem = rs1!ItemName & ""

@@ -18,6 +18,7 @@ Partial Public Class fmAP213
         With goFC
             loRs = .Execute(vSQL, 0)
             If loRs.EOF Then
+                loRs.Close()
             Else
                 loRs.Close()
                 ItemInReportItem = True
@@ -67,6 +68,8 @@ ErrHandle:
             With goFC
                 loRs2 = .Execute(vSQL, 0)
             End With
+            ' A failed query leaves no recordset, and the loop below would never reach its end.
+            If loRs2 Is Nothing Then GoTo L999
 
             If loRs2.EOF Then
             Else
@@ -100,6 +103,7 @@ ErrHandle:
             Else
                 lvReportItem = ValFS(loRs("Countitem") & "")
             End If
+            loRs.Close()
 
             lvItemTotalQty = 0
             lvItemTotalAmt = 0
@@ -131,15 +135,17 @@ ErrHandle:
                 vSQL &= "    AND i.ItemName = " & QuotStr(loRs2("ItemName") & "", False)
                 vSQL &= "    AND i.typeno = " & lvTypeNo
                 vSQL &= "    AND i.pricecap = " & QuotStr(lvPriceCap, False)
-                ' Complimentary portions are rows with a price but zero amount. Their summed
+                vSQL &= "    AND i.Price = @p0 "
+                ' Complimentary portions are rows of this price with a zero amount. Their summed
                 ' quantity is printed on a separate line below the item.
                 vSQL &= "   AND ( i.Price > 0 AND i.Amt = 0 ) "
                 vSQL &= "    AND i.refCheckNo <> '' "
                 vSQL &= "    AND i.Qty <> 0 "
                 With goFC
-                    loRs3 = .Execute(vSQL, 0)
+                    loRs3 = .OpenRS(vSQL, 0, CDec(lvPrice))
                 End With
                 lvCutQty = ValFS(loRs3("SumQty") & "")
+                loRs3.Close()
 
                 ' The totals add the full quantity, complimentary portions included, so in the
                 ' example above the total quantity grows by 5.
@@ -182,6 +188,7 @@ ErrHandle:
 NextItem:
                 loRs2.MoveNext()
             Loop
+            loRs2.Close()
 
             ' The total row is written even when no item rows were returned.
             If lbNarrowPaper = False Then

@@ -285,6 +285,7 @@ Partial Public Class fmAP213
                 vSQL = vSQL & "    on i.RefCheckNo = c.CheckNo"
                 vSQL = vSQL & sW
                 vSQL = vSQL & "   AND ( i.RefKPType is NULL or i.RefKPType <> 'NI' )"
+                vSQL = vSQL & "   AND i.ItemType <> 'NI' "
                 vSQL = vSQL & "   AND i.Price >= 0 "
                 vSQL = vSQL & " GROUP BY i.RefKPType"
                 vSQL = vSQL & " Order By i.RefKPType "
@@ -341,6 +342,7 @@ Partial Public Class fmAP213
                         vSQL = vSQL & "    on i.RefCheckNo = c.CheckNo"
                         vSQL = vSQL & sW
                         vSQL = vSQL & "   AND i.RefKPType = " & QuotStr(vKPType)
+                        vSQL = vSQL & "   AND i.ItemType <> 'NI' "
                         vSQL = vSQL & "   AND i.Amt = 0 "
                         vSQL = vSQL & "    AND i.Price > 0 "
 
@@ -613,6 +615,18 @@ LoopOcheckRemarkDiscountGroup:
 
                 If chkPayType3NI.Checked Then
 
+                    ' The company treat is the pay-type 3 part of the bills; the prepaid (NI)
+                    ' items on its bills are not in the revenue, so they come back in vCheckAmt2.
+                    vSQL = "SELECT Sum(CASE c.PayType WHEN '3' THEN c.CheckAmt - c.CashAmt WHEN 'X' THEN c.PayAmt3 ELSE 0 END) as CompanyTotal"
+                    vSQL = vSQL & "  FROM OCHECK c " & sW
+                    rs = goFC.Execute(vSQL, 0)
+                    vTotalPayType3 = ValFS(rs("CompanyTotal") & "")
+                    vSQL = "SELECT Sum(i.Amt) as SumNI FROM ORDERI i LEFT JOIN OCHECK c ON i.RefCheckNo = c.CheckNo " & sW
+                    vSQL = vSQL & "   AND c.PayType = '3' AND ( i.RefKPType = 'NI' or i.ItemType = 'NI' ) AND i.Price >= 0 "
+                    rs = goFC.Execute(vSQL, 0)
+                    vCheckAmt2 = ValFS(rs("SumNI") & "")
+                    vPayAmt3 = vTotalPayType3
+
                     vNetAmt = vNetAmt - vTotalPayType3 ' 20090429 - sum(ni)
 
                     If vCheckAmt2 <> 0 Then
@@ -743,6 +757,7 @@ LoopOcheckRemarkDiscountGroup:
 
                 Else
 
+                    .AddTable(sLine, , sTmp)
                     moPrintForm.AddFGLine(sTmp)
 
                 End If

@@ -205,6 +205,8 @@ Partial Public Class fmAP213
                 End If
 
                 '計算統計到交班表內
+                ' A deleted bill (DelMark "X") is listed but counts in no total.
+                If vDelMark = "X" Then GoTo TotalsDone
                 pvBillCount = pvBillCount + 1
                 pvOrderAmt = pvOrderAmt + vOrderAmt
                 pvCustCount = pvCustCount + vCustTotal
@@ -233,6 +235,7 @@ Partial Public Class fmAP213
                     Case Else
                         pvTotalPayOtherType = pvTotalPayOtherType + (vCheckAmt - vCashAmt)
                 End Select
+TotalsDone:
                 ' "+cash" is added when a non-cash bill also took cash.
                 If vPayType <> "" And vCashAmt > 0 Then
                     vPayTypeDscp = vPayTypeDscp & _T("+現金", "")
@@ -251,7 +254,7 @@ Partial Public Class fmAP213
                     vPayTypeDscp = vPayTypeDscp & "/" & pvVIPNo
                 End If
                 ' A deleted bill shows the first two characters of its Remark instead of any
-                ' pay-type text. Its amounts were already added to the totals above.
+                ' pay-type text. Its amounts were left out of the totals above.
                 If vDelMark = "X" Then
                     vPayTypeDscp = LeftFS(CStr(vRemark), 2)
                 End If
@@ -312,13 +315,17 @@ Partial Public Class fmAP213
             vSQL = vSQL & "  FROM ORDERI i LEFT JOIN OCHECK c ON i.Refcheckno = c.checkno "
             vSQL = vSQL & " Where CheckDate = " & goFC.QuotDate(pvOPDate)
             vSQL = vSQL & "  AND c.BillTime <> '' "
+            vSQL = vSQL & "  AND c.DelMark <> 'X' "
             vSQL = vSQL & "  AND i.ItemName Like " & QuotStr(_T("消費券", "") & "%", False) & ""
             vSQL = vSQL & "  AND i.Amt <> 0 "
             vSQL = vSQL & "   And c.ShiftID = " & QuotStr(pvShiftID, False)
             If mvShiftReportByPOSID = "Y" Then
                 vSQL = vSQL & "   AND c.POSID = " & QuotStr(gPOSID, False)
             End If
-            rs = goFC.Execute(vSQL, 0)
+            If vCasher <> "" Then
+                vSQL = vSQL & "   AND c.UserID = @p0"
+            End If
+            rs = goFC.OpenRS(vSQL, 0, CStr(vCasher))
 
             ' An aggregate with no GROUP BY returns one row even when nothing matches. The NULL
             ' sums become "" before ValFS.

@@ -222,9 +222,10 @@ Partial Public Class fmAP213
                     End While
                 End If
 
-                ' Every fetched bill counts here, whatever its DelMark. The other-payment
-                ' breakdown further down excludes DelMark "X" and selects by CheckDate, so its
-                ' rows need not add up to lvOtherPayAmt.
+                ' A deleted bill (DelMark "X") is listed but counts in no total, as in the
+                ' other-payment breakdown further down. That breakdown selects by CheckDate, so
+                ' its rows need not add up to lvOtherPayAmt.
+                If lvDelMark = "X" Then GoTo TotalsDone
                 lvCountShift = lvCountShift + 1
                 lvTotalAmt = lvTotalAmt + lvOrderAmt
                 lvTotalCustCNT = lvTotalCustCNT + lvCustTotal
@@ -252,6 +253,7 @@ Partial Public Class fmAP213
                     Case Else
                         lvOtherPayAmt = lvOtherPayAmt + (lvCheckAmt - lvCashAmt)
                 End Select
+TotalsDone:
                 ' Mixed bills keep their type name and get a cash suffix.
                 If lvPayType <> "" And lvCashAmt > 0 Then
                     lvPayTypeDscp = lvPayTypeDscp + _T("+現金")
@@ -333,19 +335,23 @@ Partial Public Class fmAP213
             .FontSize = 12
             .CurrentY = .CurrentY + 200
 
-            ' Coupon items are selected by CheckDate and item-name prefix. No cashier filter is
-            ' applied, so the figure covers the whole shift.
+            ' Coupon items are selected by CheckDate and item-name prefix, on the bills of the
+            ' cashier when one is given.
             vSQL = "SELECT sum(i.qty)  as CountPayIA, Sum(i.Amt) as TotalIAAmt "
             vSQL = vSQL & "  FROM ORDERI i LEFT JOIN OCHECK c ON i.Refcheckno = c.checkno "
             vSQL = vSQL & " Where CheckDate = " & goFC.QuotDate(pvOPDate)
             vSQL = vSQL & "  AND c.BillTime <> '' "
+            vSQL = vSQL & "  AND c.DelMark <> 'X' "
             vSQL = vSQL & "  AND i.ItemName Like " & QuotStr(_T("消費券") & "%")
             vSQL = vSQL & "  AND i.Amt <> 0 "
             vSQL = vSQL & "   And c.ShiftID = " & QuotStr(pvShiftID)
             If mvShiftReportByPOSID = "Y" Then
                 vSQL = vSQL & "   AND c.POSID = " & QuotStr(gPOSID)
             End If
-            loRs = goFC.Execute(vSQL)
+            If lvCasher <> "" Then
+                vSQL = vSQL & "   AND c.UserID = @p0"
+            End If
+            loRs = goFC.OpenRS(vSQL, 0, CStr(lvCasher))
             If loRs.EOF Then
                 lvCountPayIA1 = 0
                 lvTotalIAAmt1 = 0

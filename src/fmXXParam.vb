@@ -52,7 +52,7 @@ L1:
         ' The file is looked up in the startup folder by the assembly's file name only.
         MyFile = My.Computer.FileSystem.GetFileInfo(Application.StartupPath & "\" & FileName)
         dt = MyFile.CreationTime
-        Dim ToolTip1 As New System.Windows.Forms.ToolTip()
+        Static ToolTip1 As New System.Windows.Forms.ToolTip()
         ToolTip1.SetToolTip(Me.lblProgID, dt)
 L0:
         On Error GoTo 0

@@ -71,6 +71,14 @@ Public Class ReportTests
             loLines = PrintReport(Sub() f.cmdPrint.PerformClick())
             Assert.DoesNotContain(loLines, Function(l) l.StartsWith("A-廚房") OrElse l.StartsWith("其它#"))
             Assert.Contains("2,290", LineOf(loLines, "各部門合計"))
+            ' A prepaid (item type NI) line of a regular department stays out of its row.
+            f.chkNoDeptTotal.Checked = False
+            goFC.Execute("INSERT INTO orderi (RefCheckNo, OrderDate, TypeNo, ItemName, ItemType, RefKPType, Price, Qty, Amt) VALUES ('S2-0000001', '2026-12-15', 8, '禮券', 'NI', 'A', 500, 1, 500)")
+            loLines = PrintReport(Sub() f.cmdPrint.PerformClick())
+            AssertHasAll(loLines, "A-廚房#1,190#52%", "其它#100#04%", "禮券#1#500")
+            SaveSetting("AP7", "KP", "PrintCheck58mm", "Y")
+            Answer(Of frmMsg)(Sub() loLines = PrintReport(Sub() f.cmdPrintS.PerformClick()))
+            AssertHasAll(loLines, "A-廚房#1,190#52%", "其它#100#04%", "禮券#1#500")
         End Using
     End Sub
 
@@ -84,6 +92,11 @@ Public Class ReportTests
             loLines = PrintReport(Sub() f.cmdPrint.PerformClick())
             AssertHasAll(loLines, "牛排#500#2#1000", "#合計#2#1000")
             Assert.DoesNotContain("招待甜點#80", loLines)
+            ' A second price of the same item keeps its own complimentary count.
+            goFC.Execute("DELETE FROM xxCode WHERE CodeType = 'ShiftReportItem'; " &
+                         "INSERT INTO orderi (RefCheckNo, OrderDate, TypeNo, ItemName, RefKPType, Price, Qty, Amt) VALUES ('S2-0000001', '2026-12-15', 1, '招待甜點', 'B', 90, 2, 180)")
+            loLines = PrintReport(Sub() f.cmdPrint.PerformClick())
+            AssertHasAll(loLines, "  -招待份數-#80#1", "招待甜點#90#2#180")
         End Using
     End Sub
 
@@ -91,10 +104,16 @@ Public Class ReportTests
     Public Sub CashierAndPOSFilters_KeepToTheirChecks()
         ResetData("ShiftReportByCasher", "Y")
         Using f As fmAP213 = ScreenTests.OpenWithShift("2")
+            ' A voucher on another cashier's check stays out of this cashier's business total.
+            goFC.Execute("INSERT INTO orderi (RefCheckNo, OrderDate, TypeNo, ItemName, Price, Qty, Amt) VALUES ('S2-0000001', '2026-12-15', 7, '消費券100', -100, 1, -100)")
             ScreenTests.TypeInto(Sub() f.cmdCasher.PerformClick(), "U02")
             Dim loLines = PrintReport(Sub() f.cmdPrint.PerformClick())
-            AssertHasAll(loLines, "班別#收銀員#結帳金額", "2#U02#600", "S2-0000002#600#100#+現金")
+            AssertHasAll(loLines, "班別#收銀員#結帳金額", "2#U02#600", "S2-0000002#600#100#+現金", "營業總金額#600")
             Assert.Contains("帳單共1筆", LineOf(loLines, "總客數:2"))
+            SaveSetting("AP7", "KP", "PrintCheck58mm", "Y")
+            Answer(Of frmMsg)(Sub() loLines = PrintReport(Sub() f.cmdPrintS.PerformClick()))
+            Assert.Contains("營業總金額#600", loLines)
+            Assert.DoesNotContain(loLines, Function(l) l.Contains("消費券"))
         End Using
         ResetData("ShiftReportByPOSID", "Y")
         Using f As fmAP213 = ScreenTests.OpenWithShift("2")
@@ -102,6 +121,42 @@ Public Class ReportTests
             Assert.Contains("2#01#1,850", loLines)
             Assert.DoesNotContain("2#02#400", loLines)
             Assert.Contains("帳單共2筆", LineOf(loLines, "總客數:6"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeletedBill_IsListedButCountsInNoTotal()
+        ResetData()
+        goFC.Execute("INSERT INTO ocheck (CheckNo, CheckDate, OPDate, BillTime, ShiftID, POSID, UserID, OrderAmt, CustTotal, CheckAmt, CashAmt, DelMark, Remark) " &
+                     "VALUES ('S1-0000003', '2026-12-15', '2026-12-15', '14:00', '1', '01', 'U01', 300, 1, 300, 300, 'X', '作廢重開'); " &
+                     "INSERT INTO orderi (RefCheckNo, OrderDate, TypeNo, ItemName, RefKPType, Price, Qty, Amt) VALUES " &
+                     "('S1-0000003', '2026-12-15', 1, '牛排', 'A', 500, 1, 400), ('S1-0000003', '2026-12-15', 7, '消費券100', '', -100, 1, -100)")
+        Using f As fmAP213 = ScreenTests.OpenWithShift("1")
+            Dim loLines = PrintReport(Sub() f.cmdPrint.PerformClick())
+            AssertHasAll(loLines, "1#01#1,400", "A-廚房#1,000#67%", "S1-0000003#300#300#作廢", "  現金收入#900", "營業總金額#1,400")
+            Assert.Contains("帳單共2筆", LineOf(loLines, "總客數:5"))
+            SaveSetting("AP7", "KP", "PrintCheck58mm", "Y")
+            Answer(Of frmMsg)(Sub() loLines = PrintReport(Sub() f.cmdPrintS.PerformClick()))
+            AssertHasAll(loLines, "0003#300#作廢", "  現金收入#900", "營業總金額#1,400")
+            Assert.Contains("帳單共2筆", LineOf(loLines, "總客數:5"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CompanyTreat_ComesOffTheNetRevenueLessItsPrepaidItems()
+        ResetData()
+        goFC.Execute("UPDATE ocheck SET PayType = '3', OrderAmt = 700, CheckAmt = 700 WHERE CheckNo = 'S1-0000002'; " &
+                     "UPDATE orderh SET OrderAmt = 700 WHERE CheckNo = 'S1-0000002'; " &
+                     "INSERT INTO orderi (RefCheckNo, OrderDate, TypeNo, ItemName, ItemType, RefKPType, Price, Qty, Amt) VALUES ('S1-0000002', '2026-12-15', 8, '儲值金', 'NI', 'NI', 200, 1, 200)")
+        Using f As fmAP213 = ScreenTests.OpenWithShift("1")
+            f.chkPayType3NI.Checked = True
+            Dim loLines = PrintReport(Sub() f.cmdPrint.PerformClick())
+            Assert.Contains("900", LineOf(loLines, "營收淨額"))
+            Assert.Contains("700", LineOf(loLines, "公司招待:"))
+            SaveSetting("AP7", "KP", "PrintCheck58mm", "Y")
+            Answer(Of frmMsg)(Sub() loLines = PrintReport(Sub() f.cmdPrintS.PerformClick()))
+            Assert.Contains("900", LineOf(loLines, "營收淨額"))
+            Assert.Contains("700", LineOf(loLines, "公司招待:"))
         End Using
     End Sub
 
