@@ -470,16 +470,7 @@ NextItem:
                 oTmp = oTmp - oFreeAmt2
             End If
             If chkPayType3NI.Checked Then
-                ' The company treat is the pay-type 3 part of the bills; the prepaid (NI) items on
-                ' its bills are not in the revenue, so they come back in oSumDeduct.
-                vSQL = "SELECT Sum(CASE c.PayType WHEN '3' THEN c.CheckAmt - c.CashAmt WHEN 'X' THEN c.PayAmt3 ELSE 0 END) as CompanyTotal"
-                vSQL = vSQL & "  FROM OCHECK c " & osShiftCond
-                rs1 = goFC.Execute(vSQL)
-                oCompanyTotal = ValFS(rs1!CompanyTotal & "")
-                vSQL = "SELECT Sum(i.Amt) as SumNI FROM ORDERI i LEFT JOIN OCHECK c ON i.RefCheckNo = c.CheckNo " & osShiftCond
-                vSQL = vSQL & "   AND c.PayType = '3' AND ( i.RefKPType = 'NI' or i.ItemType = 'NI' ) AND i.Price >= 0 "
-                rs1 = goFC.Execute(vSQL)
-                oSumDeduct = ValFS(rs1!SumNI & "")
+                CalcCompanyTreat(osShiftCond, oCompanyTotal, oSumDeduct)
                 nCalcCardAmt = oCompanyTotal
                 oTmp = oTmp - oCompanyTotal
                 If oSumDeduct <> 0 Then

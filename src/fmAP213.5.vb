@@ -246,6 +246,31 @@ ErrHandle:
         Resume Next
     End Sub
 
+    ''' <summary>
+    ''' The company treat of the checks that psWhere selects (OCHECK as c): pvTotal, the pay-type
+    ''' 3 part of the bills, and pvSumNI, the prepaid (NI) items on pay-type 3 bills, which are
+    ''' not in the revenue and so come back to it.
+    ''' </summary>
+    Private Sub CalcCompanyTreat(ByVal psWhere As String, ByRef pvTotal As Object, ByRef pvSumNI As Object)
+        Dim loRs As FitsRS
+
+        On Error GoTo ErrHandle
+        vSQL = "SELECT Sum(CASE c.PayType WHEN '3' THEN c.CheckAmt - c.CashAmt WHEN 'X' THEN c.PayAmt3 ELSE 0 END) as CompanyTotal"
+        vSQL &= "  FROM OCHECK c " & psWhere
+        loRs = goFC.Execute(vSQL, 0)
+        pvTotal = ValFS(loRs("CompanyTotal") & "")
+        vSQL = "SELECT Sum(i.Amt) as SumNI FROM ORDERI i LEFT JOIN OCHECK c ON i.RefCheckNo = c.CheckNo " & psWhere
+        vSQL &= "   AND c.PayType = '3' AND ( i.RefKPType = 'NI' or i.ItemType = 'NI' ) AND i.Price >= 0 "
+        loRs = goFC.Execute(vSQL, 0)
+        pvSumNI = ValFS(loRs("SumNI") & "")
+L999:
+        On Error Resume Next
+        Exit Sub
+ErrHandle:
+        ErrorProc("CalcCompanyTreat")
+        Resume Next
+    End Sub
+
     Private Sub cmdPrintS_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPrintS.Click, cmdPrint.Click
         Dim lvCasher, lvOPDate, lvShiftID As Object
         Dim lvMsg, lvResult As String

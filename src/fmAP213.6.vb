@@ -615,16 +615,7 @@ LoopOcheckRemarkDiscountGroup:
 
                 If chkPayType3NI.Checked Then
 
-                    ' The company treat is the pay-type 3 part of the bills; the prepaid (NI)
-                    ' items on its bills are not in the revenue, so they come back in vCheckAmt2.
-                    vSQL = "SELECT Sum(CASE c.PayType WHEN '3' THEN c.CheckAmt - c.CashAmt WHEN 'X' THEN c.PayAmt3 ELSE 0 END) as CompanyTotal"
-                    vSQL = vSQL & "  FROM OCHECK c " & sW
-                    rs = goFC.Execute(vSQL, 0)
-                    vTotalPayType3 = ValFS(rs("CompanyTotal") & "")
-                    vSQL = "SELECT Sum(i.Amt) as SumNI FROM ORDERI i LEFT JOIN OCHECK c ON i.RefCheckNo = c.CheckNo " & sW
-                    vSQL = vSQL & "   AND c.PayType = '3' AND ( i.RefKPType = 'NI' or i.ItemType = 'NI' ) AND i.Price >= 0 "
-                    rs = goFC.Execute(vSQL, 0)
-                    vCheckAmt2 = ValFS(rs("SumNI") & "")
+                    CalcCompanyTreat(sW, vTotalPayType3, vCheckAmt2)
                     vPayAmt3 = vTotalPayType3
 
                     vNetAmt = vNetAmt - vTotalPayType3 ' 20090429 - sum(ni)
