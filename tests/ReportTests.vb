@@ -47,10 +47,8 @@ Public Class ReportTests
     <Fact>
     Public Sub AllOptions58mm_PrintsEverySectionWithoutError()
         ResetData(msAllParams)
-        SaveSetting("AP7", "KP", "PrintCheck58mm", "Y")
         Using f As fmAP213 = OpenAllOptions()
-            Dim loLines As List(Of String) = Nothing
-            Answer(Of frmMsg)(Sub() loLines = PrintReport(Sub() f.cmdPrintS.PerformClick()))
+            Dim loLines = Print58mm(f)
             Assert.Empty(ErrorLines())
             AssertHasAll(loLines, "A-廚房#1,190#50%", "其它#100#04%", "會員折扣#1筆#50", "[S1/!]項目#數量#金額", "牛排#2#1000",
                          "合計#3#1200", "  CD20000001-20000002", "VISA#1#200", "內用#1,750#4", "點鈔表", "2000", "總金額",
@@ -76,8 +74,7 @@ Public Class ReportTests
             goFC.Execute("INSERT INTO orderi (RefCheckNo, OrderDate, TypeNo, ItemName, ItemType, RefKPType, Price, Qty, Amt) VALUES ('S2-0000001', '2026-12-15', 8, '禮券', 'NI', 'A', 500, 1, 500)")
             loLines = PrintReport(Sub() f.cmdPrint.PerformClick())
             AssertHasAll(loLines, "A-廚房#1,190#52%", "其它#100#04%", "禮券#1#500")
-            SaveSetting("AP7", "KP", "PrintCheck58mm", "Y")
-            Answer(Of frmMsg)(Sub() loLines = PrintReport(Sub() f.cmdPrintS.PerformClick()))
+            loLines = Print58mm(f)
             AssertHasAll(loLines, "A-廚房#1,190#52%", "其它#100#04%", "禮券#1#500")
         End Using
     End Sub
@@ -110,8 +107,7 @@ Public Class ReportTests
             Dim loLines = PrintReport(Sub() f.cmdPrint.PerformClick())
             AssertHasAll(loLines, "班別#收銀員#結帳金額", "2#U02#600", "S2-0000002#600#100#+現金", "營業總金額#600")
             Assert.Contains("帳單共1筆", LineOf(loLines, "總客數:2"))
-            SaveSetting("AP7", "KP", "PrintCheck58mm", "Y")
-            Answer(Of frmMsg)(Sub() loLines = PrintReport(Sub() f.cmdPrintS.PerformClick()))
+            loLines = Print58mm(f)
             Assert.Contains("營業總金額#600", loLines)
             Assert.DoesNotContain(loLines, Function(l) l.Contains("消費券"))
         End Using
@@ -135,8 +131,7 @@ Public Class ReportTests
             Dim loLines = PrintReport(Sub() f.cmdPrint.PerformClick())
             AssertHasAll(loLines, "1#01#1,400", "A-廚房#1,000#67%", "S1-0000003#300#300#作廢", "  現金收入#900", "營業總金額#1,400")
             Assert.Contains("帳單共2筆", LineOf(loLines, "總客數:5"))
-            SaveSetting("AP7", "KP", "PrintCheck58mm", "Y")
-            Answer(Of frmMsg)(Sub() loLines = PrintReport(Sub() f.cmdPrintS.PerformClick()))
+            loLines = Print58mm(f)
             AssertHasAll(loLines, "0003#300#作廢", "  現金收入#900", "營業總金額#1,400")
             Assert.Contains("帳單共2筆", LineOf(loLines, "總客數:5"))
         End Using
@@ -153,8 +148,7 @@ Public Class ReportTests
             Dim loLines = PrintReport(Sub() f.cmdPrint.PerformClick())
             Assert.Contains("900", LineOf(loLines, "營收淨額"))
             Assert.Contains("700", LineOf(loLines, "公司招待:"))
-            SaveSetting("AP7", "KP", "PrintCheck58mm", "Y")
-            Answer(Of frmMsg)(Sub() loLines = PrintReport(Sub() f.cmdPrintS.PerformClick()))
+            loLines = Print58mm(f)
             Assert.Contains("900", LineOf(loLines, "營收淨額"))
             Assert.Contains("700", LineOf(loLines, "公司招待:"))
         End Using

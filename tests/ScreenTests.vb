@@ -103,10 +103,8 @@ Public Class ScreenTests
     <Fact>
     Public Sub Print58mm_TakesTheNarrowReport()
         ResetData()
-        SaveSetting("AP7", "KP", "PrintCheck58mm", "Y")
         Using f As fmAP213 = OpenWithShift("1")
-            Dim loLines As List(Of String) = Nothing
-            Answer(Of frmMsg)(Sub() loLines = PrintReport(Sub() f.cmdPrintS.PerformClick()))
+            Dim loLines = Print58mm(f)
             Assert.Contains("單號#結帳額#付款別", loLines)
             Assert.Contains("0001#900", loLines)
             Assert.Contains("1,400", LineOf(loLines, "營收淨額"))

@@ -70,6 +70,17 @@ Public Module TestBase
         Return loLines
     End Function
 
+    ''' <summary>
+    ''' The report that cmdPrintS prints with the setting AP7/KP/PrintCheck58mm = "Y" (58 mm); the
+    ''' message on the missing receipt printer is closed.
+    ''' </summary>
+    Public Function Print58mm(ByVal poForm As fmAP213) As List(Of String)
+        Dim loLines As List(Of String) = Nothing
+        SaveSetting("AP7", "KP", "PrintCheck58mm", "Y")
+        Answer(Of frmMsg)(Sub() loLines = PrintReport(Sub() poForm.cmdPrintS.PerformClick()))
+        Return loLines
+    End Function
+
     ''' <summary>The first report line that holds psCaption.</summary>
     Public Function LineOf(ByVal psLines As List(Of String), ByVal psCaption As String) As String
         Dim lsLine As String = psLines.FirstOrDefault(Function(l) l.Contains(psCaption))
