@@ -7,6 +7,8 @@ if ! command -v mono >/dev/null || ! command -v xvfb-run >/dev/null || [ ! -x /u
   export DEBIAN_FRONTEND=noninteractive
   apt-get update -qq && apt-get install -y -qq mono-devel xvfb xauth postgresql >/dev/null || exit 1
 fi
+# A server killed with its machine leaves its socket lock behind; while the cluster is down it is stale.
+pg_ctlcluster 15 main status >/dev/null 2>&1 || rm -f /var/run/postgresql/.s.PGSQL.5432.lock
 pg_ctlcluster 15 main start 2>/dev/null
 bash db/setup.sh ap213_test >/dev/null || exit 1
 dotnet build tests/AP213.Tests.vbproj -nologo -v q || exit 1
