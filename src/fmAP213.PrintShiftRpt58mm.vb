@@ -117,7 +117,7 @@ Partial Public Class fmAP213
             .TableSep = "#;"
             .FontBold = True
             .FontSize = 11
-            .TextAlign = CType(6, VSPrinter8Lib.TextAlignSettings)
+            .TextAlign = VSPrinter8Lib.TextAlignSettings.taCenterBottom
             ' A shift name of "SR" prints the daily cash report title instead of the shift
             ' handover title.
             If UCase(txtNewShiftName.Text) = "SR" Then
@@ -132,7 +132,7 @@ Partial Public Class fmAP213
                 moPrintForm.AddFGLine(vData)
             End If
 
-            .TextAlign = CType(6, VSPrinter8Lib.TextAlignSettings)
+            .TextAlign = VSPrinter8Lib.TextAlignSettings.taCenterBottom
             vData = _T("店別", "") & ": " & gStoreID
             .Paragraph = vData
             moPrintForm.AddFGLine(vData)
@@ -144,7 +144,7 @@ Partial Public Class fmAP213
             .CurrentY = .CurrentY + 200
             .FontBold = False
             .FontSize = 10
-            .TextAlign = CType(6, VSPrinter8Lib.TextAlignSettings)
+            .TextAlign = VSPrinter8Lib.TextAlignSettings.taCenterBottom
 
             '下面資料為交班帳單統計
             sHdr = "<700#>800#<1200;"
@@ -498,7 +498,7 @@ TotalsDone:
 
             .FontSize = 10
             .CurrentY = .CurrentY + 350
-            .TextAlign = CType(7, VSPrinter8Lib.TextAlignSettings)
+            .TextAlign = VSPrinter8Lib.TextAlignSettings.taJustBottom
             ' If Sign0213 is set, its text replaces the handover/takeover signature line. The
             ' signature line is also left off for "SR" reports.
             If Not goFC.GetParamValue("Sign0213", vStampSign) Then
