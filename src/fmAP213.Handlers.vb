@@ -30,10 +30,8 @@ Partial Public Class fmAP213
         ' The file is looked up in the startup folder by the assembly's file name, not at the
         ' assembly's own location.
         fiWork = My.Computer.FileSystem.GetFileInfo(sStartPath & "\" & sFileName)
-        Dim sVerId As Object = fiWork.CreationTime
-
         Static ttwork As New ToolTip()
-        ttwork.SetToolTip(Me.lblProgID, CStr(sVerId))
+        ttwork.SetToolTip(Me.lblProgID, CStr(fiWork.CreationTime))
 
 L0:
         On Error Resume Next

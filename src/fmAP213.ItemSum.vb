@@ -142,7 +142,7 @@ ErrHandle:
                 vSQL &= "    AND i.refCheckNo <> '' "
                 vSQL &= "    AND i.Qty <> 0 "
                 With goFC
-                    loRs3 = .OpenRS(vSQL, 0, CDec(lvPrice))
+                    loRs3 = .OpenRS(vSQL, 0, lvPrice)
                 End With
                 lvCutQty = ValFS(loRs3("SumQty") & "")
                 loRs3.Close()

@@ -351,7 +351,7 @@ TotalsDone:
             If lvCasher <> "" Then
                 vSQL = vSQL & "   AND c.UserID = @p0"
             End If
-            loRs = goFC.OpenRS(vSQL, 0, CStr(lvCasher))
+            loRs = goFC.OpenRS(vSQL, 0, lvCasher)
             If loRs.EOF Then
                 lvCountPayIA1 = 0
                 lvTotalIAAmt1 = 0

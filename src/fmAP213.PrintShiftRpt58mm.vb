@@ -36,7 +36,7 @@ Partial Public Class fmAP213
 
         moPrintForm = New frmVSPBlank
         moPrintForm.fvHeader = _
-        _T("交班表", "") & FormatFS(pvOPDate, "yyyyMMdd") & CStr(vH1)
+        _T("交班表", "") & FormatFS(pvOPDate, "yyyyMMdd") & vH1
 
         ' The printer name comes from the AP7/KP/CPrinter setting. If it is not installed, a
         ' warning is shown and the device is left unchanged.
@@ -127,7 +127,7 @@ Partial Public Class fmAP213
                 moPrintForm.AddFGLine(vData)
             Else
                 vData = "     " & _T("交班表", _
-                        "") & "-" & CStr(vH1)
+                        "") & "-" & vH1
                 .Paragraph = vData
                 moPrintForm.AddFGLine(vData)
             End If
@@ -140,7 +140,7 @@ Partial Public Class fmAP213
             .Paragraph = vData
             moPrintForm.AddFGLine(vData)
             ' The shift summary prints between the header and the bill list.
-            Call ShiftSummary58mm(pvOPDate, CStr(pvShiftID), vCasher, vCashCountStr)
+            Call ShiftSummary58mm(pvOPDate, pvShiftID, vCasher, vCashCountStr)
             .CurrentY = .CurrentY + 200
             .FontBold = False
             .FontSize = 10
@@ -325,7 +325,7 @@ TotalsDone:
             If vCasher <> "" Then
                 vSQL = vSQL & "   AND c.UserID = @p0"
             End If
-            rs = goFC.OpenRS(vSQL, 0, CStr(vCasher))
+            rs = goFC.OpenRS(vSQL, 0, vCasher)
 
             ' An aggregate with no GROUP BY returns one row even when nothing matches. The NULL
             ' sums become "" before ValFS.
