@@ -24,7 +24,7 @@ Partial Public Class fmAP213
         Dim lvPayTypeDscp As Object, lvPayTypeAmt As Decimal, lvRemark As Object
         Dim lvShiftName As String, lvPayAmt3 As Object
         Dim lvSign0213 As Object
-        Dim lvScreenCapture As String
+        Dim lvNoPreviewSR As String
         Dim lvTotalAmt As Decimal
         Dim lvCountShift As Integer
         Dim lvTotalCustCNT As Integer
@@ -556,8 +556,8 @@ TotalsDone:
         Me.Cursor = Cursors.Default
         ' Under one program with NoPreviewSR "Y", the report prints without preview. One customer
         ' setting skips printing but still shows the completion message.
-        lvScreenCapture = goFC.Param("NoPreviewSR")
-        If UCase(App.EXEName) = "AP208" And lvScreenCapture = "Y" Then
+        lvNoPreviewSR = goFC.Param("NoPreviewSR")
+        If UCase(App.EXEName) = "AP208" And lvNoPreviewSR = "Y" Then
             If gvCustApp = "MILK" Then
             Else
                 moPrintForm.vsp.PrintDoc()

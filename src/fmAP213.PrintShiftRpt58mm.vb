@@ -60,7 +60,7 @@ Partial Public Class fmAP213
         Dim pvCustCount As Integer
         Dim pvOrderAmt As Decimal
         Dim pvTotalPay As Decimal
-        Dim pvChange As Decimal
+        Dim pvTotalCashAmt As Decimal
         Dim pvTotalPayType1 As Object, pvTotalPayType2 As Object
         Dim pvTotalPayType3 As Object, pvTotalPayType4 As Object
         Dim pvTotalPayOtherType As Decimal
@@ -212,7 +212,7 @@ Partial Public Class fmAP213
                 pvCustCount = pvCustCount + vCustTotal
                 pvTotalPay = pvTotalPay + vCheckAmt
                 ' CashAmt is summed here and printed later as the cash income line.
-                pvChange = pvChange + vCashAmt
+                pvTotalCashAmt = pvTotalCashAmt + vCashAmt
 
                 ' Blank PayType is a cash-only bill and adds to no type total. "X" is a split
                 ' bill: its PayAmt1..4 go to their own totals. Any other code goes to "other".
@@ -339,7 +339,7 @@ TotalsDone:
             End If
 
             sHdr = "<1500#>1200;"
-            vData = _T("  現金收入#", "") & FormatFS(pvChange, gAmtFmt)
+            vData = _T("  現金收入#", "") & FormatFS(pvTotalCashAmt, gAmtFmt)
             .AddTable(sHdr, "", vData & ";")
             moPrintForm.AddFGLine(vData)
 

@@ -14,18 +14,18 @@ Partial Public Class fmAP213
         Dim rs1 As FitsRS, rs2 As FitsRS, msErr As String = ""
         Dim oChkAmt, oDisAmt, oOdrAmt, oSvcAmt, oDeduct As Object
         Dim oCustTotal, oPayAmt2, oTax, oTaxAmt As Object
-        Dim oAmt, oAdjAmt, oAmtFree, oDel As Object
+        Dim oAmt, oAdjAmt, oAmtFree, oCustCap As Object
         Dim oNO, oItem, oQty, oL, oM, oMsg, oTmp, oTmpSum As Object
         Dim oKPType, oKPDscp, oDeptFreeAmt, oDeptTotal As Object
         Dim oSum, oSumPre, oSumPay, oSumTotal, oSalesTotal As Object
         Dim oTotal, oTotalTbl, oPPTotal, oDeductTotal As Object
         Dim oFreeAmt, oFreeAmt2, oCountFree, oRetQty, oRetAmt As Object
         Dim oSumQty, oSumAmt, oCap, oPrice, oRemark As Object
-        Dim oFrom, oTO, osCateg, osTo, oSingOdrAmt, oDiffOdrAmt As Object
+        Dim oFrom, oTO, osPrevInvNo, osTo, oCountInv, oCountInvNo As Object
         Dim oInvAmt, oSumInvAmt, oDelcount, oDelAmt As Object
         Dim osTblType, oTblSales, oTmpPerson, oObjCount As Object
         Dim oAmt1, oAmt2, oAmt3 As Object, osPOSID As Object
-        Dim oPayType1 As Object, oPayType2 As Object, oPayType3 As Object, oPayType1_N As Object
+        Dim oPayType1 As Object, oPayType2 As Object, oPayType3 As Object, oPayType4 As Object
         Dim oCompanyTotal As Object, oSumDeduct As Object
         Dim osShiftCond As String, osWkStr As String, oChkCardType As String
         Dim oCash As Decimal, oScale As Decimal, oTOTKPAMT As Decimal
@@ -111,7 +111,7 @@ Partial Public Class fmAP213
         Loop
 
         'Main Pay Type
-        getMainPayType(oPayType1, oPayType2, oPayType3, oPayType1_N)
+        getMainPayType(oPayType1, oPayType2, oPayType3, oPayType4)
 
         With moPrintForm.vsp
             .CurrentY = .CurrentY + 100 : .FontBold = True : .FontSize = 12
@@ -961,25 +961,25 @@ NextItem:
                 .CurrentY = .CurrentY + 50
                 ' Column titles come from the lblCustTotal codes. Built-in labels are used when a
                 ' code is missing.
-                If Not GetCodeDscp("lblCustTotal", "1", oDel, "", Nothing) Then
+                If Not GetCodeDscp("lblCustTotal", "1", oCustCap, "", Nothing) Then
                     oCountTitle(0) = _T("大人")
                 Else
-                    oCountTitle(0) = oDel
+                    oCountTitle(0) = oCustCap
                 End If
-                If Not GetCodeDscp("lblCustTotal", "2", oDel, "", Nothing) Then
+                If Not GetCodeDscp("lblCustTotal", "2", oCustCap, "", Nothing) Then
                     oCountTitle(1) = _T("小孩")
                 Else
-                    oCountTitle(1) = oDel
+                    oCountTitle(1) = oCustCap
                 End If
-                If Not GetCodeDscp("lblCustTotal", "3", oDel, "", Nothing) Then
+                If Not GetCodeDscp("lblCustTotal", "3", oCustCap, "", Nothing) Then
                     oCountTitle(2) = _T("男")
                 Else
-                    oCountTitle(2) = oDel
+                    oCountTitle(2) = oCustCap
                 End If
-                If Not GetCodeDscp("lblCustTotal", "4", oDel, "", Nothing) Then
+                If Not GetCodeDscp("lblCustTotal", "4", oCustCap, "", Nothing) Then
                     oCountTitle(3) = _T("女")
                 Else
-                    oCountTitle(3) = oDel
+                    oCountTitle(3) = oCustCap
                 End If
 
                 ' This selects how many guest-type columns to print; any other value prints
@@ -1107,7 +1107,7 @@ NextItem:
                 .Paragraph = ""
                 .FontBold = False
                 osPOSID = rs1!POSID & ""
-                oSingOdrAmt = ValFS(rs1!CountInv & "")
+                oCountInv = ValFS(rs1!CountInv & "")
                 oMsg = osPOSID & _T("_發票起迄號碼: ")
                 .Paragraph = oMsg
                 moPrintForm.AddFGLine(oMsg)
@@ -1121,10 +1121,10 @@ NextItem:
                 ' numbers equals the invoice count, the run is unbroken and the single range built
                 ' above is kept. For example, 1001 to 1050 with 50 invoices gives 1050 - 1001 + 1
                 ' = 50. A gap or a repeated number makes the two differ and starts the walk below.
-                oDiffOdrAmt = ValFS(oTO) - ValFS(oFrom) + 1
-                osCateg = ""
+                oCountInvNo = ValFS(oTO) - ValFS(oFrom) + 1
+                osPrevInvNo = ""
                 osTo = ""
-                If oDiffOdrAmt <> oSingOdrAmt Then
+                If oCountInvNo <> oCountInv Then
                     vSQL = "Select i.InvNo "
                     vSQL = vSQL & " From INVOICE i   Left Join OCHECK c "
                     vSQL = vSQL & "   ON i.CheckNO = c.CheckNo "
@@ -1135,28 +1135,28 @@ NextItem:
 
                     Do Until rs2.EOF
                         osTo = rs2!InvNo & ""
-                        If osCateg = "" Then
+                        If osPrevInvNo = "" Then
                             oMsg = "  " & osTo & "-"
-                            osCateg = osTo
-                        ElseIf ValFS(Mid(osTo, 3)) - ValFS(Mid(osCateg, 3)) <> 1 Then
+                            osPrevInvNo = osTo
+                        ElseIf ValFS(Mid(osTo, 3)) - ValFS(Mid(osPrevInvNo, 3)) <> 1 Then
                             ' Any step other than +1 closes the current range and opens a new one.
                             ' That includes a repeated number, which is a step of 0.
-                            oMsg = oMsg & Mid(osCateg, 3) & vbCrLf
+                            oMsg = oMsg & Mid(osPrevInvNo, 3) & vbCrLf
                             oMsg = oMsg & "  " & osTo & "-"
                         Else
                             ' Even consecutive numbers start a new range when the text from the
                             ' eighth character on is one of these four values.
                             Select Case Mid(osTo, 8)
                                 Case "250", "500", "750", "000"
-                                    oMsg = oMsg & Mid(osCateg, 3) & vbCrLf
+                                    oMsg = oMsg & Mid(osPrevInvNo, 3) & vbCrLf
                                     oMsg = oMsg & "  " & osTo & "-"
 
                             End Select
 
                         End If
-                        ' osCateg always holds the previous invoice, not the start of the current
+                        ' osPrevInvNo always holds the previous invoice, not the start of the current
                         ' range, so the end printed at a break is the last number before it.
-                        osCateg = osTo
+                        osPrevInvNo = osTo
                         rs2.MoveNext()
                     Loop
                     ' This closes the last open range with the final invoice number, without its

@@ -23,19 +23,19 @@ Partial Public Class fmAP213
         Dim sTmp As String = "", sTmp1 As String = ""
         Dim vOPDate As Object = pvOPDate
         Dim vShiftID As Object = pvShiftID
-        Dim sPayType3, sPayType3Name, sPayType4, sPayType4Name As String
+        Dim sPayName1, sPayName2, sPayName3, sPayName4 As String
         Dim sW As String, sLine As String, sPOSID As String
         Dim vCheckOrderAmt, vCheckAmt, vTaxAmt, vCheckCustTotal, vSumVAR As Object
         Dim vDiscount, vDeductAmt, vSumPayAmt2, vPOSCheckAmt, vDiffOrderAmt As Object
         Dim vFreeAmt, vFreeAmt2, vFreeAmt2Deduct, vKPType, vKPTypeFreeAmt As Object
         Dim iQty, iAmt, iSumQty, iSumAmt, vQty, vAmt, vSum As Object
-        Dim vRevenue, vOrderAmt, vNetAmt, vTotalPayType3, vCheckAmt2 As Object
+        Dim vRevenue, vOrderAmt, vNetAmt, vTotalPayType3, vSumNI As Object
         Dim vAverage, vAdvAmt, vDeptCharge, vCouponAmt, vCouponQty As Object
         Dim vPrice, vPriceCap, vCustCap As Object
-        Dim vCountInv, vMinNo, vMaxNo, vInvNoRange, vCountHeader As Object
+        Dim vCountInv, vMinNo, vMaxNo, vInvNoRange, vCountInvNo As Object
         Dim vPrevInvNo, vInvNo, vSumInvAmt, vInvCheckAmt, vCountWaste As Object
-        Dim vTblOrderAmt, vOrderAmt2, vTblDiscount, vTblPayAmt, vCheckDate As Object
-        Dim sItemName As String, sI As String, sRemark As String, sRemark3 As String
+        Dim vTblOrderAmt, vOrderAmt2, vTblDiscount, vTblPayAmt, vCheckCount As Object
+        Dim sItemName As String, sI As String, sTblType As String, sRemark3 As String
         Dim sData As String, sCardType As String, sExcludeWhere As String, vStr As String
         Dim iTmp As Decimal, vPercent As Decimal, vLCheckAmt As Decimal, vPayAmt3 As Decimal
 
@@ -144,11 +144,11 @@ Partial Public Class fmAP213
 
             rsS1.MoveNext()
         Loop
-        sPayType3 = ""
-        sPayType3Name = ""
-        sPayType4 = ""
-        sPayType4Name = ""
-        Call getMainPayType(sPayType3, sPayType3Name, sPayType4, sPayType4Name)
+        sPayName1 = ""
+        sPayName2 = ""
+        sPayName3 = ""
+        sPayName4 = ""
+        Call getMainPayType(sPayName1, sPayName2, sPayName3, sPayName4)
 
         With moPrintForm.vsp
 
@@ -615,14 +615,14 @@ LoopOcheckRemarkDiscountGroup:
 
                 If chkPayType3NI.Checked Then
 
-                    CalcCompanyTreat(sW, vTotalPayType3, vCheckAmt2)
+                    CalcCompanyTreat(sW, vTotalPayType3, vSumNI)
                     vPayAmt3 = vTotalPayType3
 
                     vNetAmt = vNetAmt - vTotalPayType3 ' 20090429 - sum(ni)
 
-                    If vCheckAmt2 <> 0 Then
+                    If vSumNI <> 0 Then
 
-                        vNetAmt = vNetAmt + vCheckAmt2 ' 20090429 + sum(ni)
+                        vNetAmt = vNetAmt + vSumNI ' 20090429 + sum(ni)
 
                     End If
 
@@ -1530,11 +1530,11 @@ LoopOcheckRemarkDiscountGroup:
                         ' invoices gives 10 <> 9, so the numbers are walked and every break is
                         ' listed. Duplicates can hide a gap in this count, which is why the
                         ' duplicate check below always runs.
-                        vCountHeader = ValFS(vMaxNo) - ValFS(vMinNo) + 1
+                        vCountInvNo = ValFS(vMaxNo) - ValFS(vMinNo) + 1
                         vPrevInvNo = ""
                         vInvNo = ""
 
-                        If vCountHeader <> vCountInv Then
+                        If vCountInvNo <> vCountInv Then
 
                             vSQL = "Select i.InvNo "
                             vSQL = vSQL & " From INVOICE i   Left Join OCHECK c "
@@ -1953,22 +1953,22 @@ LoopOcheckRemarkDiscountGroup:
                     vShiftID = pvShiftID
                     Do While Not rs.EOF
 
-                        sRemark = rs("TblType") & ""
-                        vCheckDate = 0
+                        sTblType = rs("TblType") & ""
+                        vCheckCount = 0
 
                         If mvShiftReportByPOSID = "Y" Then
 
-                            CalcTblSales(vOPDate, vShiftID, sRemark, _
+                            CalcTblSales(vOPDate, vShiftID, sTblType, _
                                      vCheckAmt, vTaxAmt, vTblOrderAmt, _
                                      vOrderAmt2, vTblDiscount, vDeductAmt, vTblPayAmt, vSum, _
-                                     vCheckDate, vSumVAR, sPOSID)
+                                     vCheckCount, vSumVAR, sPOSID)
 
                         Else
 
-                            CalcTblSales(vOPDate, vShiftID, sRemark, _
+                            CalcTblSales(vOPDate, vShiftID, sTblType, _
                                      vCheckAmt, vTaxAmt, vTblOrderAmt, _
                                      vOrderAmt2, vTblDiscount, vDeductAmt, vTblPayAmt, vSum, _
-                                     vCheckDate, vSumVAR)
+                                     vCheckCount, vSumVAR)
 
                         End If
 
@@ -1987,16 +1987,16 @@ LoopOcheckRemarkDiscountGroup:
                             vAverage = 0
 
                         End If
-                        ' A table type is printed only when CalcTblSales reports vCheckDate
+                        ' A table type is printed only when CalcTblSales reports vCheckCount
                         ' above 0. For takeaway types, found by the first two characters, that
                         ' count is shown in place of guests.
-                        If vCheckDate > 0 Then
+                        If vCheckCount > 0 Then
 
-                            Select Case LeftFS(sRemark, 2)
+                            Select Case LeftFS(sTblType, 2)
 
                                 Case _T("外賣"), _T("外帶"), _T("外櫃"), _T("外送")
 
-                                    vAverage = vTblPayAmt / vCheckDate
+                                    vAverage = vTblPayAmt / vCheckCount
 
                                     If vAverage <> Int(vAverage) Then
 
@@ -2004,13 +2004,13 @@ LoopOcheckRemarkDiscountGroup:
 
                                     End If
 
-                                    sTmp1 = sRemark & "#" & _
+                                    sTmp1 = sTblType & "#" & _
                                             FormatFS(vTblPayAmt, gAmtFmt) & "#" & _
-                                            vCheckDate & ";"
+                                            vCheckCount & ";"
 
                                 Case Else
 
-                                    sTmp1 = sRemark & "#" & _
+                                    sTmp1 = sTblType & "#" & _
                                             FormatFS(vTblPayAmt, gAmtFmt) & "#" & _
                                             vSum & ";"
 
