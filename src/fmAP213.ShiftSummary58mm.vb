@@ -117,7 +117,7 @@ Partial Public Class fmAP213
         Do While Not rsS1.EOF
 
             ' This overwrites vShiftID. sW limits the rows to a single ShiftID, so it still
-            ' holds the requested shift for later use. It is reset to pvShiftID at 1814 before
+            ' holds the requested shift for later use. It is reset to pvShiftID below, before
             ' the table-type section.
             vShiftID = rsS1("ShiftID") & ""
             sPOSID = rsS1("POSID") & ""
@@ -270,7 +270,7 @@ Partial Public Class fmAP213
                 End If
 
                 ' With this option on, the comped value is added into the department base here
-                ' and subtracted again at 555, so net revenue is unchanged while the
+                ' and subtracted again below, so net revenue is unchanged while the
                 ' department figures show gross amounts.
                 If chkFreeAmt2.Checked Then
 
@@ -332,8 +332,8 @@ Partial Public Class fmAP213
 
                     End If
 
-                    ' This adds each department's comped value to its row, matching what 242
-                    ' added to vFreeAmt2, so the department shares stay on the same base.
+                    ' This adds each department's comped value to its row, matching what was
+                    ' added to vFreeAmt2 above, so the department shares stay on the same base.
                     If chkFreeAmt2.Checked Then
 
                         vSQL = ""
@@ -460,7 +460,7 @@ LoopPOSOrderIShiftSummaryAmt_5:
                 .FontBold = False
 
                 ' Negative-price items that carry a department are discount items. Their
-                ' negative sum becomes vOrderAmt and is added into net revenue at 551.
+                ' negative sum becomes vOrderAmt and is added into net revenue below.
                 vSQL = "SELECT i.TypeNo, i.ItemName, i.Price "
                 vSQL = vSQL & "   , Sum(i.Qty) as SumQty"
                 vSQL = vSQL & "   , Sum(i.Amt) as SumAmt"
@@ -629,7 +629,7 @@ LoopOcheckRemarkDiscountGroup:
                 End If
 
                 ' For TALNONOR the over-collected amount (Tax) is added into net revenue and
-                ' printed before it. Other installations print it after the net at 647 without
+                ' printed before it. Other installations print it after the net below without
                 ' adding it.
                 If gvCustApp = "TALNONOR" Then
 
@@ -729,7 +729,7 @@ LoopOcheckRemarkDiscountGroup:
                 vSQL = vSQL & "    ON i.RefCheckNo = c.CheckNo "
                 vSQL = vSQL & sW
                 ' Advance-receipt items are those with department NI or item type NI. These
-                ' rows are excluded from the department base at 204 and 205, so they are not
+                ' rows are excluded from the department base above, so they are not
                 ' part of revenue.
                 vSQL = vSQL & "   AND ( i.RefKPType = 'NI' or i.ItemType = 'NI' ) "
                 vSQL = vSQL & "   AND i.Price >= 0 "
@@ -795,7 +795,7 @@ LoopOcheckRemarkDiscountGroup:
                 vSQL = vSQL & "    ON i.RefCheckNo = c.CheckNo "
                 vSQL = vSQL & sW
                 ' Expense rows are found by an ItemName prefix, not by item type. The same
-                ' prefix is excluded from the deduction list at 943.
+                ' prefix is excluded from the deduction list below.
                 vSQL = vSQL & "  AND i.ItemName like " & QuotStr(_T("支出") & "%")
                 vSQL = vSQL & "  Order By c.ShiftID, c.CheckNo"
 
@@ -964,7 +964,7 @@ LoopOcheckRemarkDiscountGroup:
                     .Paragraph = ""
                     vQty = ValFS(rs("SumQty") & "") * -1
                     ' vOrderAmt is reused here for the return amount. Net revenue was already
-                    ' computed at 551, so this does not change it. Moving that computation
+                    ' computed above, so this does not change it. Moving that computation
                     ' below this point would change the net.
                     vOrderAmt = ValFS(rs("SumAmt") & "") * -1
 
@@ -1295,7 +1295,7 @@ LoopOcheckRemarkDiscountGroup:
 
                 ' The array has indices 0 to 4. Labels are filled only when guest counts are
                 ' entered. The Select Case below reads rs, which must still be the guest-count
-                ' recordset from 1215, so no query may be placed between them.
+                ' recordset read above, so no query may be placed between them.
                 Dim sCustTotal(4) As Object
 
                 If gsInputCustCount <> "N" Then
@@ -1812,7 +1812,7 @@ LoopOcheckRemarkDiscountGroup:
 
                             vAmt = vAmt + ValFS(rs2("AdjustAmt") & "")
                             ' sExcludeWhere names orderi by its table name, not an alias. It
-                            ' only fits the subquery at 1726, which leaves orderi unaliased.
+                            ' only fits the subquery above, which leaves orderi unaliased.
                             sExcludeWhere = sExcludeWhere & " and orderi.Refcheckno <> " _
                                  & QuotStr(rs2("CheckNo") & "")
                             rs2.MoveNext()
